@@ -11,6 +11,12 @@ Partial Module CodeAlg
     Public WithEvents Окно10Интернет10 As runI
     Public WithEvents Окно20Окно20 As runF
     Public WithEvents _Полезные_объекты0_Полезные_объекты0 As runF
+    Public WithEvents Окно10ТекстНик0 As runT
+    Public WithEvents Окно10ТекстПочта0 As runT
+    Public WithEvents Окно10ТекстПароль0 As runT
+    Public WithEvents Окно10ТекстОтвет0 As runT
+    Public WithEvents Окно10КнопкаРегистрация0 As runB
+    Public WithEvents Окно10Браузер10 As runW
 
     ''' <summary>
     ''' When the window's MainForm property passes DaOrNet, proj.isCLOSING is set before exiting, so
