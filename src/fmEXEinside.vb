@@ -91,7 +91,9 @@ Namespace fmEXEinside
             If Contentquery <> "" Then
                 zapros.ContentType = Contenttype
                 Dim telo = Encoding.UTF8.GetBytes(Contentquery)
-                zapros.GetRequestStream().Write(telo, 0, telo.Length)
+                Using potok = zapros.GetRequestStream()
+                    potok.Write(telo, 0, telo.Length)
+                End Using
             End If
             Using otvet = zapros.GetResponse(), chtenie As New StreamReader(otvet.GetResponseStream())
                 Dim kuda = otvet.Headers("Location")
