@@ -7,7 +7,6 @@
 Public Class SignupTests
 
     Shared Sub New()
-        WindowsFormsSynchronizationContext.AutoInstall = False
         Dim svobodny As New TcpListener(IPAddress.Loopback, 0)
         svobodny.Start()
         Dim port = CType(svobodny.LocalEndpoint, IPEndPoint).Port
