@@ -19,6 +19,7 @@ Public Class SignupTests
     End Sub
 
     Public Sub New()
+        ' The program that ClosingTheMainWindowEndsTheProgram ends leaves isCLOSING set.
         proj.isCLOSING = False
         Postroit()
     End Sub
