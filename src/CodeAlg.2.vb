@@ -17,15 +17,15 @@ Partial Module CodeAlg
         ' it.
         RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Executequery()
         ' Each pair is written as name=value followed by "&", so later pairs can be added straight
-        ' on. The entered text goes in exactly as typed.
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = "nickname=" & RunProj.GetObjFromUniqName("Окно1.ТекстНик").Props.Text & "&"
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "email=" & RunProj.GetObjFromUniqName("Окно1.ТекстПочта").Props.Text & "&"
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "password=" & RunProj.GetObjFromUniqName("Окно1.ТекстПароль").Props.Text & "&"
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "password_confirm=" & RunProj.GetObjFromUniqName("Окно1.ТекстПароль").Props.Text & "&"
+        ' on. The entered text goes in URL-encoded, so an &, =, + or space stays inside its value.
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = "nickname=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.ТекстНик").Props.Text) & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "email=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.ТекстПочта").Props.Text) & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "password=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.ТекстПароль").Props.Text) & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "password_confirm=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.ТекстПароль").Props.Text) & "&"
         ' userq and userq1 both take the chosen question from the same list.
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "userq=" & RunProj.GetObjFromUniqName("Окно1.СписокВопрос").Props.Text & "&"
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "userq1=" & RunProj.GetObjFromUniqName("Окно1.СписокВопрос").Props.Text & "&"
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "answer1=" & RunProj.GetObjFromUniqName("Окно1.ТекстОтвет").Props.Text & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "userq=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.СписокВопрос").Props.Text) & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "userq1=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.СписокВопрос").Props.Text) & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "answer1=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно1.ТекстОтвет").Props.Text) & "&"
         ' These fields are fixed: the same age, language, service and empty names are sent on
         ' every sign-up.
         RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "qa1=custom&age=20&key=&lang=en&service=30&lg_id=&qtype=user&fname=&lname=&gender=0&"

@@ -26,7 +26,7 @@ Partial Module CodeAlg
         RunProj.GetObjFromUniqName("Окно2.Окно2").Props.Hide()
         ' Appends "word=<text>&" to whatever ПамятьАргументы already holds, so the value grows
         ' with every click.
-        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "word=" & RunProj.GetObjFromUniqName("Окно2.Текст1").Props.Text & "&"
+        RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value = RunProj.GetObjFromUniqName("Окно1.ПамятьАргументы").Props.Value & "word=" & WebUtility.UrlEncode(RunProj.GetObjFromUniqName("Окно2.Текст1").Props.Text) & "&"
         ' Executequery reads the target, body, content type and method, so all four must be set
         ' before it is called.
         RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Urltogo = "https://www.icq.com/register/index.php"

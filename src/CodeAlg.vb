@@ -64,9 +64,9 @@ Partial Module CodeAlg
     ''' </summary>
     Public Sub Окно10Браузер10_StatusTextChangedNado(sender As Object, e As EventArgs) Handles Окно10Браузер10.StatusTextChanged
         '=включпоказproc
-        If sender.StatusText <> "" AndAlso Uri.IsWellFormedUriString(sender.StatusText, UriKind.RelativeOrAbsolute) = True Then
-            ' Only non-empty text that parses as a URI is stored, so plain status messages or an
-            ' empty status never overwrite the last remembered link.
+        If sender.StatusText <> "" AndAlso Uri.IsWellFormedUriString(sender.StatusText, UriKind.Absolute) = True Then
+            ' Only non-empty text that parses as an absolute URI is stored, so plain status messages
+            ' or an empty status never overwrite the last remembered link.
             sender.lastLink = sender.StatusText
         End If
         '=конецпоказproc

@@ -29,7 +29,8 @@ Public Class SignupTests
         Register("ivan")
         Assert.True(Окно20Окно20.Visible)
         Assert.Equal(120, RunProj.GetObjFromUniqName("Окно2.Рисунок1").Props.Image.Width)
-        Assert.StartsWith("nickname=ivan&email=ivan@example.org&password=secret&password_confirm=secret&userq=Девичья фамилия матери?&userq1=Девичья фамилия матери?&answer1=Petrova&qa1=custom&", Memory("ПамятьАргументы"))
+        Dim polya = HttpUtility.ParseQueryString(Memory("ПамятьАргументы"))
+        Assert.Equal({"nickname=ivan", "email=ivan@example.org", "password=" & Parol, "password_confirm=" & Parol, "userq=Девичья фамилия матери?", "userq1=Девичья фамилия матери?", "answer1=Petrova", "qa1=custom"}, polya.AllKeys.Take(8).Select(Function(k) k & "=" & polya(k)))
         Dim icq_ln = Split(Split(Memory("ПамятьАргументы"), "&icq_ln=")(1), "&")(0)
         Assert.Equal(SignupServer.Checks(Gnm())(0), icq_ln)
         Assert.EndsWith("&icq_ln=" & icq_ln & "&gnm=" & Gnm() & "&", Memory("ПамятьАргументы"))
@@ -60,8 +61,9 @@ Public Class SignupTests
     <Fact>
     Public Sub AWrongWordOrAnEmptyNicknameShowsTheServersFault()
         Register("ivan")
-        Окно20Текст10.Text = "0000"
+        Окно20Текст10.Text = "2+2"
         ClosingTheMessage(Sub() Окно20Кнопка10.PerformClick())
+        Assert.Equal("2+2", HttpUtility.ParseQueryString(Memory("ПамятьАргументы"))("word"))
         Assert.Equal("The word in the picture is wrong.", Memory("ПамятьПеременная"))
         Register("")
         Окно20Текст10.Text = SignupServer.Checks(Gnm())(1)
@@ -102,10 +104,12 @@ Public Class SignupTests
         Assert.True(program.Join(10000))
     End Sub
 
+    Private Const Parol = "se&c=r +t"
+
     Private Sub Register(nik As String)
         Окно10ТекстНик0.Text = nik
         Окно10ТекстПочта0.Text = "ivan@example.org"
-        Окно10ТекстПароль0.Text = "secret"
+        Окно10ТекстПароль0.Text = Parol
         Окно10ТекстОтвет0.Text = "Petrova"
         Окно10Окно10.Show()
         Окно10КнопкаРегистрация0.PerformClick()
