@@ -31,7 +31,7 @@ Public Class SignupTests
         Assert.Equal(120, RunProj.GetObjFromUniqName("Окно2.Рисунок1").Props.Image.Width)
         Dim polya = HttpUtility.ParseQueryString(Memory("ПамятьАргументы"))
         Assert.Equal({"nickname=ivan", "email=ivan@example.org", "password=" & Parol, "password_confirm=" & Parol, "userq=Девичья фамилия матери?", "userq1=Девичья фамилия матери?", "answer1=Petrova", "qa1=custom"}, polya.AllKeys.Take(8).Select(Function(k) k & "=" & polya(k)))
-        Dim icq_ln = Split(Split(Memory("ПамятьАргументы"), "&icq_ln=")(1), "&")(0)
+        Dim icq_ln = polya("icq_ln")
         Assert.Equal(SignupServer.Checks(Gnm())(0), icq_ln)
         Assert.EndsWith("&icq_ln=" & icq_ln & "&gnm=" & Gnm() & "&", Memory("ПамятьАргументы"))
     End Sub
