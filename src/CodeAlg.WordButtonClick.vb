@@ -35,9 +35,8 @@ Partial Module CodeAlg
         RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Httpmethod = "POST"
         RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Executequery()
 
-        ' A non-empty redirect URL is taken as success; the comparison is passed through CStr and
-        ' then returnBoolean.
-        If returnBoolean(CStr(RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Urlredirect <> "")) Then
+        ' A non-empty redirect URL is taken as success.
+        If returnBoolean(RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Urlredirect <> "") Then
             RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Urltogo = RunProj.GetObjFromUniqName("Окно1.Интернет1").Props.Urlredirect
             ' Fetches the redirect target with the same object, so Resultquery now holds that
             ' page.
